@@ -1776,7 +1776,9 @@ Public Class frmDrareRix
             'Bitmap生成
             Dim bitmap As New Bitmap(pbxPerson.Image)
             '画像ファイル保存（Png）（本人キャプチャ保存）
-            bitmap.Save(strPersonFile, System.Drawing.Imaging.ImageFormat.Png)
+            Using fs As New System.IO.FileStream(strPersonFile, System.IO.FileMode.Create)
+                bitmap.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
+            End Using
         Catch ex As Exception
 
         End Try

@@ -1,0 +1,100 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives frmDrareRix as the program does: a data folder of its own under a temporary
+''' XDG_CONFIG_HOME, the form shown under Xvfb, dialogs and message boxes answered by the test.
+''' </summary>
+Module TestHelper
+
+    Public Function NewDataFolder(Optional ByVal strXml As String = Nothing) As String
+        Dim strHome As String = IO.Path.Combine(IO.Path.GetTempPath(), "DrareRixTest" & Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", strHome)
+        Dim strFolder As String = IO.Path.Combine(strHome, "DrareRix")
+        IO.Directory.CreateDirectory(strFolder)
+        If strXml IsNot Nothing Then
+            IO.File.WriteAllText(IO.Path.Combine(strFolder, "DrareRix.xml"), strXml)
+        End If
+        Return strFolder
+    End Function
+
+    Public Function OpenForm() As frmDrareRix
+        Dim frm As New frmDrareRix
+        frm.Show()
+        Pump()
+        Return frm
+    End Function
+
+    Public Sub Pump(Optional ByVal nMilliseconds As Integer = 50)
+        Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop While swatch.ElapsedMilliseconds < nMilliseconds
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action while a timer hands each dialog that it opens (message boxes included) to
+    ''' the next handler, in order; a dialog left over once the handlers are used up is cancelled.
+    ''' Returns the text of every message box met.
+    ''' </summary>
+    Public Function RunWithDialogs(ByVal action As Action, ByVal ParamArray handlers As Action(Of Form)()) As List(Of String)
+        Dim lstTexts As New List(Of String)
+        Dim setSeen As New HashSet(Of Form)
+        Dim frmsBefore As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick,
+            Sub()
+                For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                    If Not frm.Visible OrElse frmsBefore.Contains(frm) OrElse Not setSeen.Add(frm) Then
+                        Continue For
+                    End If
+                    If frm.GetType().Name = "MessageBoxForm" Then
+                        lstTexts.Add(CStr(GetPrivate(frm, "msgbox_text")))
+                    End If
+                    If setSeen.Count <= handlers.Length Then
+                        handlers(setSeen.Count - 1)(frm)
+                    Else
+                        frm.DialogResult = DialogResult.Cancel
+                    End If
+                Next
+            End Sub
+        tmr.Start()
+        Try
+            action()
+            Pump()
+        Finally
+            tmr.Stop()
+            tmr.Dispose()
+        End Try
+        Return lstTexts
+    End Function
+
+    Public Function Reply(ByVal result As DialogResult) As Action(Of Form)
+        Return Sub(frm) frm.DialogResult = result
+    End Function
+
+    ''' <summary>
+    ''' Opens the tree's context menu on the node with a right click, as the user does.
+    ''' </summary>
+    Public Sub RightClickNode(ByVal frm As frmDrareRix, ByVal tvNode As TreeNode)
+        Dim args As New MouseEventArgs(MouseButtons.Right, 1, tvNode.Bounds.X + 2, tvNode.Bounds.Y + 2, 0)
+        CallPrivate(frm.tvGoods, "OnMouseDown", args)
+        CallPrivate(frm.tvGoods, "OnMouseUp", args)
+    End Sub
+
+    Public Function CallPrivate(ByVal target As Object, ByVal strName As String, ByVal ParamArray args As Object()) As Object
+        Dim types As Type() = args.Select(Function(a) a.GetType()).ToArray()
+        Return target.GetType().GetMethod(strName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, types, Nothing).Invoke(target, args)
+    End Function
+
+    Public Function GetPrivate(ByVal target As Object, ByVal strName As String) As Object
+        Dim t As Type = target.GetType()
+        Do Until t.GetField(strName, BindingFlags.Instance Or BindingFlags.NonPublic) IsNot Nothing
+            t = t.BaseType
+        Loop
+        Return t.GetField(strName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
+    End Function
+
+End Module

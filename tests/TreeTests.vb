@@ -1,0 +1,108 @@
+Public Class TreeTests
+
+    Private Const PAGE As String = "<Page GCPurl=""http://shop.example/a"" GCPprice=""100"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" GCPCardFlag=""0"" GCPShopName=""A"" GCPNote="""" GCPQueryWord="""" GCPCategory=""0"" GCPMinPrice="""" />"
+
+    Private Shared Function Goods(ByVal strName As String, ByVal strWarning As String, ByVal dtFrom As Date, Optional ByVal strPages As String = "") As String
+        Return String.Format("<Goods Name=""{0}"" UseWarning=""{1}"" FromDate=""{2:yyyy/MM/dd}"" DaySpan=""30"" Memo="""">{3}</Goods>", strName, strWarning, dtFrom, strPages)
+    End Function
+
+    Public Shared Function Doc(ByVal ParamArray strGoods As String()) As String
+        Return "<?xml version=""1.0"" encoding=""UTF-8""?><DOC>" & String.Join("", strGoods) & "</DOC>"
+    End Function
+
+    Private Shared Function Names(ByVal frm As frmDrareRix) As String()
+        Return frm.tvGoods.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub J1_StartLoadsProductsAndSelectsTheFirst()
+        NewDataFolder(Doc(Goods("Coffee", "False", Today, PAGE), Goods("Tea", "False", Today)))
+        Using frm As frmDrareRix = OpenForm()
+            Assert.Equal("商品", frm.tvGoods.Nodes(0).Text)
+            Assert.Equal({"Coffee", "Tea"}, Names(frm))
+            Assert.Same(frm.tvGoods.Nodes(0).Nodes(0), frm.tvGoods.SelectedNode)
+            Assert.Equal(1, frm.dgvGoods.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J1_StartWithoutDataShowsThePlaceholder()
+        NewDataFolder()
+        Using frm As frmDrareRix = OpenForm()
+            Assert.Equal({"新しい商品名"}, Names(frm))
+            Assert.Same(frm.tvGoods.Nodes(0).Nodes(0), frm.tvGoods.SelectedNode)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J2_ProductPastItsDateIsRedAndWarned()
+        NewDataFolder(Doc(Goods("Old", "True", Today.AddDays(-30)), Goods("New", "True", Today.AddDays(-29)), Goods("Off", "False", Today.AddDays(-90))))
+        Dim frm As frmDrareRix = Nothing
+        Dim lstTexts As List(Of String) = RunWithDialogs(Sub() frm = OpenForm(), Reply(DialogResult.OK))
+        Using frm
+            Assert.Equal({"購入期限が来た商品があります。(赤いフォルダ)"}, lstTexts)
+            Dim tvNodes As TreeNodeCollection = frm.tvGoods.Nodes(0).Nodes
+            Assert.Equal({2, 3}, {tvNodes(0).ImageIndex, tvNodes(0).SelectedImageIndex})
+            Assert.NotEqual(2, tvNodes(1).ImageIndex)
+            Assert.NotEqual(2, tvNodes(2).ImageIndex)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J2_NothingDueGivesNoWarning()
+        NewDataFolder(Doc(Goods("New", "True", Today)))
+        Dim frm As frmDrareRix = Nothing
+        Assert.Empty(RunWithDialogs(Sub() frm = OpenForm()))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub J3_ClosingSavesAndANewWindowReadsItBack()
+        Dim strFolder As String = NewDataFolder(Doc(Goods("Coffee", "False", Today)))
+        Using frm As frmDrareRix = OpenForm()
+            frm.tsmiTreeAdd.PerformClick()
+            frm.tsmiMainFormClose.PerformClick()
+            Pump()
+            Assert.False(frm.Visible)
+        End Using
+        Assert.Contains("新しい商品名", IO.File.ReadAllText(IO.Path.Combine(strFolder, "DrareRix.xml")))
+        Using frm As frmDrareRix = OpenForm()
+            Assert.Equal({"Coffee", "新しい商品名"}, Names(frm))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J11_PropertyDialogWritesTheProductAndRecolours()
+        Dim strFolder As String = NewDataFolder(Doc(Goods("Coffee", "False", Today)))
+        Using frm As frmDrareRix = OpenForm()
+            Dim tvNode As TreeNode = frm.tvGoods.Nodes(0).Nodes(0)
+            RightClickNode(frm, tvNode)
+            Dim bLetterRefused, bDigitRefused As Boolean
+            RunWithDialogs(Sub() frm.tsmiTreeProperty.PerformClick(),
+                Sub(dlg)
+                    Dim frmProp As frmProperty = DirectCast(dlg, frmProperty)
+                    Assert.Equal("Coffee", frmProp.txbGoodsName.Text)
+                    frmProp.ckbxUseWarnig.Checked = True
+                    frmProp.dtpFrom.Value = Today.AddDays(-40)
+                    bLetterRefused = KeyRefused(frmProp.rtxbDaySpan, "a"c)
+                    bDigitRefused = KeyRefused(frmProp.rtxbDaySpan, "7"c) OrElse KeyRefused(frmProp.rtxbDaySpan, ChrW(8))
+                    frmProp.rtxbDaySpan.Text = "30"
+                    frmProp.txbMemo.Text = "every month"
+                    frmProp.OK_Button.PerformClick()
+                End Sub)
+            Assert.True(bLetterRefused)
+            Assert.False(bDigitRefused)
+            Dim xmlElm As XmlElement = DirectCast(tvNode.Tag, XmlElement)
+            Assert.Equal({"True", Format(Today.AddDays(-40), "yyyy/MM/dd"), "30", "every month"},
+                         {xmlElm.GetAttribute("UseWarning"), xmlElm.GetAttribute("FromDate"), xmlElm.GetAttribute("DaySpan"), xmlElm.GetAttribute("Memo")})
+            Assert.Equal({2, 3}, {tvNode.ImageIndex, tvNode.SelectedImageIndex})
+        End Using
+    End Sub
+
+    Private Shared Function KeyRefused(ByVal txb As TextBox, ByVal ch As Char) As Boolean
+        Dim e As New KeyPressEventArgs(ch)
+        CallPrivate(txb, "OnKeyPress", e)
+        Return e.Handled
+    End Function
+
+End Class
