@@ -302,15 +302,15 @@ Public Class frmDrareRix
                     xmlAttr.Value = "0"
                     xmlElm.Attributes.Append(xmlAttr)
                 End If
-                If Not xmlElm.HasAttribute("QueryWord") Then
+                If Not xmlElm.HasAttribute("GCPQueryWord") Then
                     Dim xmlAttr As XmlAttribute
-                    xmlAttr = Me.m_xmlDocGoods.CreateAttribute("QueryWord")
+                    xmlAttr = Me.m_xmlDocGoods.CreateAttribute("GCPQueryWord")
                     xmlAttr.Value = ""
                     xmlElm.Attributes.Append(xmlAttr)
                 End If
-                If Not xmlElm.HasAttribute("Category") Then
+                If Not xmlElm.HasAttribute("GCPCategory") Then
                     Dim xmlAttr As XmlAttribute
-                    xmlAttr = Me.m_xmlDocGoods.CreateAttribute("Category")
+                    xmlAttr = Me.m_xmlDocGoods.CreateAttribute("GCPCategory")
                     xmlAttr.Value = "0"
                     xmlElm.Attributes.Append(xmlAttr)
                 End If
@@ -482,6 +482,7 @@ Public Class frmDrareRix
         Dim dt As DataTable
         dt = CType(Me.dgvGoods.DataSource, DataSet).Tables(0)
         Me.LoadToRowGoods(xmlElmGoods, dt)
+        dgvGoods_RowsAdded(Me.dgvGoods, New DataGridViewRowsAddedEventArgs(Me.dgvGoods.Rows.Count - 1, 1))
 
     End Sub
     '-------------------------------------------------------------------------------
@@ -584,6 +585,7 @@ Public Class frmDrareRix
                 Dim dt As DataTable
                 dt = CType(Me.dgvGoods.DataSource, DataSet).Tables(0)
                 Me.LoadToRowGoods(xmlElmGoods, dt)
+                dgvGoods_RowsAdded(Me.dgvGoods, New DataGridViewRowsAddedEventArgs(Me.dgvGoods.Rows.Count - 1, 1))
 
             End If
         End If
@@ -812,6 +814,10 @@ Public Class frmDrareRix
         'データソースの指定
         Me.dgvGoods.DataSource = ds
         Me.dgvGoods.DataMember = dt.TableName
+        ' Mono's DataGridView raises no RowsAdded for bound rows, so they are coloured here.
+        For Each dgvRow As DataGridViewRow In Me.dgvGoods.Rows
+            dgvGoods_RowsAdded(Me.dgvGoods, New DataGridViewRowsAddedEventArgs(dgvRow.Index, 1))
+        Next
 
         Dim nColumnIndex As Integer
 
@@ -1066,8 +1072,9 @@ Public Class frmDrareRix
 
         If e.RowIndex <> dgvGoods.NewRowIndex Then
             ' Only cells the user has actually changed are validated. Reloaded values pass through
-            ' unchecked.
-            If Me.dgvGoods.IsCurrentCellDirty Then
+            ' unchecked. Mono never sets IsCurrentCellDirty and raises this event only when an edit
+            ' is committed, so a cell in edit mode counts as changed.
+            If Me.dgvGoods.IsCurrentCellDirty OrElse Me.dgvGoods.IsCurrentCellInEditMode Then
 
                 If e.ColumnIndex = dgvIndex.GOODS_PRICE OrElse e.ColumnIndex = dgvIndex.GOODS_QUANTITY OrElse e.ColumnIndex = dgvIndex.GOODS_POSTAGE OrElse e.ColumnIndex = dgvIndex.GOODS_FEE OrElse e.ColumnIndex = dgvIndex.GOODS_POINT OrElse e.ColumnIndex = dgvIndex.GOODS_INNER_QUANTITY Then
 
@@ -1098,6 +1105,14 @@ Public Class frmDrareRix
 
         ' The row error is cleared once a cell passes validation.
         Me.dgvGoods.Rows(e.RowIndex).ErrorText = Nothing
+
+    End Sub
+
+    Private Sub dgvGoods_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dgvGoods.DataError
+
+        ' Mono's DataGridView parses the typed text before CellValidating, so a non-number ends
+        ' here and gets the same row error text.
+        Me.dgvGoods.Rows(e.RowIndex).ErrorText = "数値を入力します。"
 
     End Sub
 
@@ -1235,6 +1250,30 @@ Public Class frmDrareRix
         Me.dgvGoods.Rows(e.RowIndex).Cells(nColumnIndex).Style.BackColor = Color.Pink
         nColumnIndex = dgvIndex.GOODS_URL
         Me.dgvGoods.Rows(e.RowIndex).Cells(nColumnIndex).Style.BackColor = Color.Pink
+
+    End Sub
+    '-------------------------------------------------------------------------------
+    '機能      :削除キー
+    '
+    '-------------------------------------------------------------------------------
+    Private Sub dgvGoods_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgvGoods.KeyDown
+
+        ' Mono's DataGridView removes the selected rows on Delete without raising UserDeletingRow,
+        ' so each row is put to dgvGoods_UserDeletingRow here first, and the grid's own deletion
+        ' then finds no selection.
+        If e.KeyCode <> Keys.Delete OrElse Not Me.dgvGoods.AllowUserToDeleteRows Then
+            Return
+        End If
+
+        For Each dgvRow As DataGridViewRow In Me.dgvGoods.SelectedRows
+            Dim eRow As New DataGridViewRowCancelEventArgs(dgvRow)
+            dgvGoods_UserDeletingRow(Me.dgvGoods, eRow)
+            If eRow.Cancel = False Then
+                Me.dgvGoods.Rows.Remove(dgvRow)
+            End If
+        Next
+        Me.dgvGoods.ClearSelection()
+        e.Handled = True
 
     End Sub
     '--------------------------------------------------------------------------------
@@ -1455,6 +1494,7 @@ Public Class frmDrareRix
         Dim dt As DataTable
         dt = CType(Me.dgvGoods.DataSource, DataSet).Tables(0)
         Me.LoadToRowGoods(xmlElmGoods, dt)
+        dgvGoods_RowsAdded(Me.dgvGoods, New DataGridViewRowsAddedEventArgs(Me.dgvGoods.Rows.Count - 1, 1))
 
     End Sub
 
@@ -1581,7 +1621,8 @@ Public Class frmDrareRix
         Me.m_xmlElmRoot.RemoveChild(xmlElmGoods)
 
         'ツリーから削除
-        Me.tvGoods.Nodes.Remove(Me.m_tvNodeFocus)
+        ' Removed from its own parent: Mono's tvGoods.Nodes.Remove ignores a node below the top level.
+        Me.m_tvNodeFocus.Remove()
         ' Cleared because the node no longer exists.
         Me.m_tvNodeFocus = Nothing
 

@@ -99,6 +99,69 @@ Public Class TreeTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J3_FailedSaveSaysSoAndKeepsTheWindowOpen()
+        Dim strFolder As String = NewDataFolder()
+        IO.Directory.CreateDirectory(IO.Path.Combine(strFolder, "DrareRix.xml"))
+        Using frm As frmDrareRix = OpenForm()
+            Assert.Equal({"データの保存に失敗しました。"}, RunWithDialogs(Sub() frm.Close(), Reply(DialogResult.OK)))
+            Assert.True(frm.Visible)
+            IO.Directory.Delete(IO.Path.Combine(strFolder, "DrareRix.xml"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J11_TreeMenuAddsDeletesAndCopies()
+        NewDataFolder(Doc(Goods("Coffee", "False", Today), Goods("Tea", "False", Today)))
+        Using frm As frmDrareRix = OpenForm()
+            Dim xmlElmRoot As XmlElement = DirectCast(DirectCast(frm.tvGoods.Nodes(0).Nodes(0).Tag, XmlElement).ParentNode, XmlElement)
+            RightClickNode(frm, frm.tvGoods.Nodes(0))
+            Assert.False(frm.tsmiTreeDel.Enabled)
+            frm.tsmiTreeAdd.PerformClick()
+            Assert.Equal("新しい商品名", frm.tvGoods.SelectedNode.Text)
+            Assert.True(frm.tvGoods.SelectedNode.IsEditing)
+            frm.tvGoods.SelectedNode.EndEdit(True)
+            Assert.Equal({"Coffee", "Tea", "新しい商品名"}, xmlElmRoot.ChildNodes.Cast(Of XmlElement).Select(Function(x) x.GetAttribute("Name")).ToArray())
+
+            RightClickNode(frm, frm.tvGoods.Nodes(0).Nodes(1))
+            frm.tsmiTreeTextCopy.PerformClick()
+            Assert.Equal("Tea", Clipboard.GetText())
+
+            RightClickNode(frm, frm.tvGoods.Nodes(0).Nodes(1))
+            Assert.Equal(1, RunWithDialogs(Sub() frm.tsmiTreeDel.PerformClick(), Reply(DialogResult.Cancel)).Count)
+            Assert.Equal(3, xmlElmRoot.ChildNodes.Count)
+            RightClickNode(frm, frm.tvGoods.Nodes(0).Nodes(1))
+            RunWithDialogs(Sub() frm.tsmiTreeDel.PerformClick(), Reply(DialogResult.OK))
+            Assert.Equal({"Coffee", "新しい商品名"}, Names(frm))
+            Assert.Equal({"Coffee", "新しい商品名"}, xmlElmRoot.ChildNodes.Cast(Of XmlElement).Select(Function(x) x.GetAttribute("Name")).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J12_RenameWritesTheNameAndRefusesEmptyAndRoot()
+        NewDataFolder(Doc(Goods("Coffee", "False", Today)))
+        Using frm As frmDrareRix = OpenForm()
+            Dim tvNode As TreeNode = frm.tvGoods.Nodes(0).Nodes(0)
+            Dim xmlElm As XmlElement = DirectCast(tvNode.Tag, XmlElement)
+            Rename(frm, tvNode, "Espresso")
+            Assert.Equal({"Espresso", "Espresso"}, {tvNode.Text, xmlElm.GetAttribute("Name")})
+            Rename(frm, tvNode, "")
+            Assert.Equal({"Espresso", "Espresso"}, {tvNode.Text, xmlElm.GetAttribute("Name")})
+            frm.tvGoods.Nodes(0).BeginEdit()
+            Assert.False(frm.tvGoods.Nodes(0).IsEditing)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Edits the node's label in the tree's own edit box, as the user does.
+    ''' </summary>
+    Private Shared Sub Rename(ByVal frm As frmDrareRix, ByVal tvNode As TreeNode, ByVal strLabel As String)
+        tvNode.BeginEdit()
+        DirectCast(GetPrivate(frm.tvGoods, "edit_text_box"), TextBox).Text = strLabel
+        tvNode.EndEdit(False)
+        Pump()
+    End Sub
+
     Private Shared Function KeyRefused(ByVal txb As TextBox, ByVal ch As Char) As Boolean
         Dim e As New KeyPressEventArgs(ch)
         CallPrivate(txb, "OnKeyPress", e)
