@@ -19,12 +19,41 @@ Module TestHelper
         Return strFolder
     End Function
 
-    Public Function OpenForm() As frmDrareRix
-        Dim frm As New frmDrareRix
+    ''' <summary>
+    ''' The search site stand-in, started once, and the browser engine stand-in, as the start
+    ''' command sets them up.
+    ''' </summary>
+    Private s_site As Net.HttpListener
+
+    Private Function StartStandIns() As Net.HttpListener
+        Dim tcp As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        tcp.Start()
+        Dim nPort As Integer = DirectCast(tcp.LocalEndpoint, Net.IPEndPoint).Port
+        tcp.Stop()
+        Environment.SetEnvironmentVariable("MONO_BROWSER_ENGINE", "webkit")
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & nPort)
+        Return SearchSite.SearchSite.Start(nPort)
+    End Function
+
+    Public Function OpenForm(Optional ByVal frm As frmDrareRix = Nothing) As frmDrareRix
+        If s_site Is Nothing Then
+            s_site = StartStandIns()
+        End If
+        frm = If(frm, New frmDrareRix)
         frm.Show()
         Pump()
         Return frm
     End Function
+
+    ''' <summary>
+    ''' Pumps messages until the browser has loaded its page.
+    ''' </summary>
+    Public Sub WaitLoaded(ByVal wb As WebBrowser)
+        Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+        Do While (wb.IsBusy OrElse wb.Document Is Nothing) AndAlso swatch.ElapsedMilliseconds < 10000
+            Pump(20)
+        Loop
+    End Sub
 
     Public Sub Pump(Optional ByVal nMilliseconds As Integer = 50)
         Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()

@@ -1,0 +1,136 @@
+Public Class BrowserTests
+
+    Private Const SHOP_URL As String = "http://shop.example/item?id=42&x=1"
+    Private Const PRODUCT As String = "<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""" />"
+
+    ''' <summary>
+    ''' A notice link as the search site hands it out: u is the shop URL in Base64 with '=' sent as '*'.
+    ''' </summary>
+    Private Shared Function NoticeLink(ByVal strShopUrl As String) As String
+        Dim strU As String = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(strShopUrl)).Replace("=", "*")
+        Return "http://www.pricecheck.example/GCPNotice.htm?u=" & strU & "&pr=1980&po=1&c=1&s=BeanShop"
+    End Function
+
+    ''' <summary>
+    ''' Opens the window and runs a search on the search page, as the user does before taking a link.
+    ''' </summary>
+    Private Shared Function OpenWithSearch() As frmDrareRix
+        NewDataFolder(TreeTests.Doc(PRODUCT))
+        Dim frm As frmDrareRix = OpenForm()
+        WaitLoaded(frm.wbGCP)
+        frm.wbGCP.Navigate(AppConstClass.GCP_URL & "?txbQueryWord=coffee&dlMainCategory=2&txbMinPrice=900")
+        WaitLoaded(frm.wbGCP)
+        Return frm
+    End Function
+
+    Private Shared Function Pages(ByVal frm As frmDrareRix) As XmlElement()
+        Return DirectCast(frm.tvGoods.Nodes(0).Nodes(0).Tag, XmlElement).ChildNodes.Cast(Of XmlElement).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub J1_StatusShowsLoadingThenDone()
+        NewDataFolder()
+        Dim frm As New frmDrareRix
+        Dim lstTexts As New List(Of String)
+        AddHandler frm.tsslMessage.TextChanged, Sub() lstTexts.Add(frm.tsslMessage.Text)
+        Using frm
+            OpenForm(frm)
+            WaitLoaded(frm.wbGCP)
+            Assert.Equal({"処理中です...暫くお待ちください。", "完了"}, lstTexts)
+            Assert.Equal(AppConstClass.GCP_URL, frm.wbGCP.Url.ToString())
+            Assert.Equal("商品検索", frm.wbGCP.DocumentTitle)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J9_PastedNoticeLinkBecomesAPage()
+        Using frm As frmDrareRix = OpenWithSearch()
+            Clipboard.SetText(NoticeLink(SHOP_URL))
+            frm.tsmiLvPaste.PerformClick()
+            Dim xmlElm As XmlElement = Pages(frm).Single()
+            Assert.Equal({SHOP_URL, "1980", "1", "BeanShop", "coffee", "2", "900"},
+                         {"GCPurl", "GCPprice", "GCPCardFlag", "GCPShopName", "GCPQueryWord", "GCPCategory", "GCPMinPrice"}.Select(Function(a) xmlElm.GetAttribute(a)).ToArray())
+            Dim row As DataGridViewRow = frm.dgvGoods.Rows.Cast(Of DataGridViewRow).Single()
+            Assert.Equal({1980L - 1L, 1979L}, {row.Cells(dgvIndex.GOODS_TOTAL_PRICE).Value, row.Cells(dgvIndex.GOODS_PER_PRICE).Value})
+            Assert.Equal(Color.Pink, row.Cells(dgvIndex.GOODS_TOTAL_PRICE).Style.BackColor)
+
+            Assert.Equal({"登録済みです。"}, RunWithDialogs(Sub() frm.tsmiLvPaste.PerformClick(), Reply(DialogResult.OK)))
+            Clipboard.SetText(NoticeLink(SHOP_URL).Replace("www.pricecheck.example", "www.other.example"))
+            Assert.Empty(RunWithDialogs(Sub() frm.tsmiLvPaste.PerformClick()))
+            Assert.Single(Pages(frm))
+            Assert.Equal(1, frm.dgvGoods.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J9_LinkDroppedOnTheGridBecomesAPage()
+        Using frm As frmDrareRix = OpenWithSearch()
+            Dim data As New DataObject(DataFormats.Text, NoticeLink(SHOP_URL))
+            CallPrivate(frm.dgvGoods, "OnDragDrop", New DragEventArgs(data, 0, 10, 10, DragDropEffects.Link, DragDropEffects.Link))
+            Assert.Equal(SHOP_URL, Pages(frm).Single().GetAttribute("GCPurl"))
+            Assert.Equal(SHOP_URL, frm.dgvGoods(dgvIndex.GOODS_URL, 0).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J10_ReplayPutsTheConditionsBackIntoTheSearchForm()
+        Using frm As frmDrareRix = OpenWithSearch()
+            Clipboard.SetText(NoticeLink(SHOP_URL))
+            frm.tsmiLvPaste.PerformClick()
+            frm.wbGCP.Navigate(AppConstClass.GCP_URL)
+            WaitLoaded(frm.wbGCP)
+
+            frm.dgvGoods.Rows(0).Selected = True
+            Dim args As New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0)
+            CallPrivate(frm.dgvGoods, "OnMouseDown", args)
+            CallPrivate(frm.dgvGoods, "OnMouseUp", args)
+            Assert.True(frm.tsmiLvReplay.Enabled)
+            frm.tsmiLvReplay.PerformClick()
+            Dim form As HtmlElement = frm.wbGCP.Document.Forms(0)
+            Assert.Equal({"coffee", "2", "900"}, {form.All("txbQueryWord").GetAttribute("value"), form.All("dlMainCategory").GetAttribute("selectedIndex"), form.All("txbMinPrice").GetAttribute("value")})
+
+            frm.dgvGoods(dgvIndex.GOODS_CATEGORY, 0).Value = ""
+            CallPrivate(frm.dgvGoods, "OnMouseDown", args)
+            CallPrivate(frm.dgvGoods, "OnMouseUp", args)
+            Assert.False(frm.tsmiLvReplay.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J13_TabMenuReloadsTheSearchPageAndClosesOtherTabs()
+        Using frm As frmDrareRix = OpenWithSearch()
+            Dim args As New MouseEventArgs(MouseButtons.Right, 1, 10, 5, 0)
+            CallPrivate(frm.tbcBrowsers, "OnMouseDown", args)
+            CallPrivate(frm.tbcBrowsers, "OnMouseUp", args)
+            Assert.Equal({True, False}, {frm.tsmiBrowserReload.Enabled, frm.tsmiBrowserDel.Enabled})
+            frm.tsmiBrowserReload.PerformClick()
+            WaitLoaded(frm.wbGCP)
+            Assert.Equal(AppConstClass.GCP_URL, frm.wbGCP.Url.ToString())
+            Assert.Equal("", frm.wbGCP.Document.Forms(0).All("txbQueryWordH").GetAttribute("value"))
+
+            frm.tbcBrowsers.SelectedTab = frm.tpFacebook
+            CallPrivate(frm.tbcBrowsers, "OnMouseDown", args)
+            CallPrivate(frm.tbcBrowsers, "OnMouseUp", args)
+            Assert.Equal({False, True}, {frm.tsmiBrowserReload.Enabled, frm.tsmiBrowserDel.Enabled})
+            frm.tsmiBrowserDel.PerformClick()
+            Assert.Equal({"検索"}, frm.tbcBrowsers.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J16_ShowOpensTheCheckedPageInTheTab()
+        NewDataFolder()
+        Using frm As frmDrareRix = OpenForm()
+            frm.tbcBrowsers.SelectedTab = frm.tpFacebook
+            frm.btnBrwsLaunch.PerformClick()
+            Pump(300)
+            Assert.Null(frm.wbFacebook.Url)
+            frm.rbtnFBKH.Checked = True
+            frm.btnBrwsLaunch.PerformClick()
+            WaitLoaded(frm.wbFacebook)
+            Assert.Equal("http://www.social-page.example/knowhow", frm.wbFacebook.Url.ToString())
+            Assert.Equal("http://www.social-page.example/knowhow", frm.wbFacebook.DocumentTitle)
+        End Using
+    End Sub
+
+End Class
