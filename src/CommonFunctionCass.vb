@@ -13,8 +13,10 @@ Public Class CommonFunctionCass
         Dim dirApplicationData As String = _
             GetFolderPath(SpecialFolder.ApplicationData)
 
-        ' Plain concatenation, so strAppName should not start with a backslash.
-        Dim AppPath As String = dirApplicationData & "\" & strAppName
+        ' Plain concatenation, so strAppName should not start with a separator. The system's own
+        ' separator keeps the path whole where it is handed to another program (Mono reads a
+        ' backslash in a command line as an escape).
+        Dim AppPath As String = dirApplicationData & System.IO.Path.DirectorySeparatorChar & strAppName
         ' Created on demand so callers can write settings here without checking first.
         If System.IO.Directory.Exists(AppPath) = False Then
             System.IO.Directory.CreateDirectory(AppPath)

@@ -20,7 +20,7 @@ Module TestHelper
     End Function
 
     ''' <summary>
-    ''' The search site stand-in, started once, and the browser engine stand-in, as the start
+    ''' The search site stand-in, started once, the browser engine stand-in and stubs/path on PATH, as the start
     ''' command sets them up.
     ''' </summary>
     Private s_site As Net.HttpListener
@@ -32,6 +32,11 @@ Module TestHelper
         tcp.Stop()
         Environment.SetEnvironmentVariable("MONO_BROWSER_ENGINE", "webkit")
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & nPort)
+        Dim strStubs As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.Directory.Exists(IO.Path.Combine(strStubs, "stubs", "path"))
+            strStubs = IO.Path.GetDirectoryName(strStubs.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(strStubs, "stubs", "path") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Return SearchSite.SearchSite.Start(nPort)
     End Function
 
