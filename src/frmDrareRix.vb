@@ -482,6 +482,7 @@ Public Class frmDrareRix
         Dim dt As DataTable
         dt = CType(Me.dgvGoods.DataSource, DataSet).Tables(0)
         Me.LoadToRowGoods(xmlElmGoods, dt)
+        ' Coloured here as well: Mono's grid raises no RowsAdded for a bound row.
         dgvGoods_RowsAdded(Me.dgvGoods, New DataGridViewRowsAddedEventArgs(Me.dgvGoods.Rows.Count - 1, 1))
 
     End Sub
@@ -585,6 +586,7 @@ Public Class frmDrareRix
                 Dim dt As DataTable
                 dt = CType(Me.dgvGoods.DataSource, DataSet).Tables(0)
                 Me.LoadToRowGoods(xmlElmGoods, dt)
+                ' Coloured here as well: Mono's grid raises no RowsAdded for a bound row.
                 dgvGoods_RowsAdded(Me.dgvGoods, New DataGridViewRowsAddedEventArgs(Me.dgvGoods.Rows.Count - 1, 1))
 
             End If
@@ -1494,6 +1496,7 @@ Public Class frmDrareRix
         Dim dt As DataTable
         dt = CType(Me.dgvGoods.DataSource, DataSet).Tables(0)
         Me.LoadToRowGoods(xmlElmGoods, dt)
+        ' Coloured here as well: Mono's grid raises no RowsAdded for a bound row.
         dgvGoods_RowsAdded(Me.dgvGoods, New DataGridViewRowsAddedEventArgs(Me.dgvGoods.Rows.Count - 1, 1))
 
     End Sub
