@@ -63,12 +63,19 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
-    Public Sub J9_LinkDroppedOnTheGridBecomesAPage()
+    Public Sub J9_LinkDroppedOnTheGridOrAProductBecomesAPage()
         Using frm As frmDrareRix = OpenWithSearch()
             Dim data As New DataObject(DataFormats.Text, NoticeLink(SHOP_URL))
             CallPrivate(frm.dgvGoods, "OnDragDrop", New DragEventArgs(data, 0, 10, 10, DragDropEffects.Link, DragDropEffects.Link))
             Assert.Equal(SHOP_URL, Pages(frm).Single().GetAttribute("GCPurl"))
             Assert.Equal(SHOP_URL, frm.dgvGoods(dgvIndex.GOODS_URL, 0).Value)
+
+            Dim tvNode As TreeNode = frm.tvGoods.Nodes(0).Nodes(0)
+            Dim pt As Point = frm.tvGoods.PointToScreen(New Point(tvNode.Bounds.X + 2, tvNode.Bounds.Y + 2))
+            data = New DataObject(DataFormats.Text, NoticeLink(SHOP_URL & "&y=2"))
+            CallPrivate(frm.tvGoods, "OnDragDrop", New DragEventArgs(data, 0, pt.X, pt.Y, DragDropEffects.Link, DragDropEffects.Link))
+            Assert.Equal({SHOP_URL, SHOP_URL & "&y=2"}, Pages(frm).Select(Function(x) x.GetAttribute("GCPurl")).ToArray())
+            Assert.Equal(2, frm.dgvGoods.Rows.Count)
         End Using
     End Sub
 
