@@ -98,7 +98,6 @@ Namespace Mono.WebKit
         Public Event LoadFinished As LoadFinishedEventHandler
 
         Public ReadOnly Property Navigation As Object
-        Public ReadOnly Property Initialized As Boolean = True
 
         Public Sub New()
             Me.Navigation = InterfaceProxy.Create(New Navigator(Me), GetType(INavigation))
