@@ -88,17 +88,14 @@ Public Class BrowserTests
             WaitLoaded(frm.wbGCP)
 
             frm.dgvGoods.Rows(0).Selected = True
-            Dim args As New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0)
-            CallPrivate(frm.dgvGoods, "OnMouseDown", args)
-            CallPrivate(frm.dgvGoods, "OnMouseUp", args)
+            RightClick(frm.dgvGoods, 10, 10)
             Assert.True(frm.tsmiLvReplay.Enabled)
             frm.tsmiLvReplay.PerformClick()
             Dim form As HtmlElement = frm.wbGCP.Document.Forms(0)
             Assert.Equal({"coffee", "2", "900"}, {form.All("txbQueryWord").GetAttribute("value"), form.All("dlMainCategory").GetAttribute("selectedIndex"), form.All("txbMinPrice").GetAttribute("value")})
 
             frm.dgvGoods(dgvIndex.GOODS_CATEGORY, 0).Value = ""
-            CallPrivate(frm.dgvGoods, "OnMouseDown", args)
-            CallPrivate(frm.dgvGoods, "OnMouseUp", args)
+            RightClick(frm.dgvGoods, 10, 10)
             Assert.False(frm.tsmiLvReplay.Enabled)
         End Using
     End Sub
@@ -106,9 +103,7 @@ Public Class BrowserTests
     <Fact>
     Public Sub J13_TabMenuReloadsTheSearchPageAndClosesOtherTabs()
         Using frm As frmDrareRix = OpenWithSearch()
-            Dim args As New MouseEventArgs(MouseButtons.Right, 1, 10, 5, 0)
-            CallPrivate(frm.tbcBrowsers, "OnMouseDown", args)
-            CallPrivate(frm.tbcBrowsers, "OnMouseUp", args)
+            RightClick(frm.tbcBrowsers, 10, 5)
             Assert.Equal({True, False}, {frm.tsmiBrowserReload.Enabled, frm.tsmiBrowserDel.Enabled})
             frm.tsmiBrowserReload.PerformClick()
             WaitLoaded(frm.wbGCP)
@@ -116,8 +111,7 @@ Public Class BrowserTests
             Assert.Equal("", frm.wbGCP.Document.Forms(0).All("txbQueryWordH").GetAttribute("value"))
 
             frm.tbcBrowsers.SelectedTab = frm.tpFacebook
-            CallPrivate(frm.tbcBrowsers, "OnMouseDown", args)
-            CallPrivate(frm.tbcBrowsers, "OnMouseUp", args)
+            RightClick(frm.tbcBrowsers, 10, 5)
             Assert.Equal({False, True}, {frm.tsmiBrowserReload.Enabled, frm.tsmiBrowserDel.Enabled})
             frm.tsmiBrowserDel.PerformClick()
             Assert.Equal({"検索"}, frm.tbcBrowsers.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())

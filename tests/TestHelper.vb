@@ -110,12 +110,17 @@ Module TestHelper
     End Function
 
     ''' <summary>
-    ''' Opens the tree's context menu on the node with a right click, as the user does.
+    ''' Presses and releases the right button on the control at (x, y), as the user does to open
+    ''' its context menu.
     ''' </summary>
+    Public Sub RightClick(ByVal ctl As Control, ByVal x As Integer, ByVal y As Integer)
+        Dim args As New MouseEventArgs(MouseButtons.Right, 1, x, y, 0)
+        CallPrivate(ctl, "OnMouseDown", args)
+        CallPrivate(ctl, "OnMouseUp", args)
+    End Sub
+
     Public Sub RightClickNode(ByVal frm As frmDrareRix, ByVal tvNode As TreeNode)
-        Dim args As New MouseEventArgs(MouseButtons.Right, 1, tvNode.Bounds.X + 2, tvNode.Bounds.Y + 2, 0)
-        CallPrivate(frm.tvGoods, "OnMouseDown", args)
-        CallPrivate(frm.tvGoods, "OnMouseUp", args)
+        RightClick(frm.tvGoods, tvNode.Bounds.X + 2, tvNode.Bounds.Y + 2)
     End Sub
 
     Public Function CallPrivate(ByVal target As Object, ByVal strName As String, ByVal ParamArray args As Object()) As Object
