@@ -37,6 +37,13 @@ Public Class CommonFunctionCass
         psi.FileName = strProgramPath
         ''引数を指定する
         psi.Arguments = strArguments
+        ' Mono's shell execution cannot open a web address (it finds xdg-open but never runs it),
+        ' so on Mono an http/https address goes to xdg-open itself.
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso _
+            (strProgramPath.StartsWith("http://") OrElse strProgramPath.StartsWith("https://")) Then
+            psi.FileName = "xdg-open"
+            psi.Arguments = """" & strProgramPath & """"
+        End If
 
         ' Start failures are shown in a message box and swallowed, so callers get no signal that
         ' the program did not launch.

@@ -1231,6 +1231,21 @@ Public Class frmDrareRix
     End Sub
 
     '-------------------------------------------------------------------------------
+    '機能      :商品ページ表示　ダブルクリック
+    '
+    '-------------------------------------------------------------------------------
+    Private Sub dgvGoods_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgvGoods.MouseDoubleClick
+
+        ' Mono's DataGridView raises no RowHeaderMouseDoubleClick, so on Mono a double-click on a
+        ' row header is handed on from here.
+        Dim hti As DataGridView.HitTestInfo = Me.dgvGoods.HitTest(e.X, e.Y)
+        If hti.Type = DataGridViewHitTestType.RowHeader AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+            dgvGoods_RowHeaderMouseDoubleClick(Me.dgvGoods, New DataGridViewCellMouseEventArgs(-1, hti.RowIndex, e.X, e.Y, e))
+        End If
+
+    End Sub
+
+    '-------------------------------------------------------------------------------
     '機能      :行追加完了
     '
     '-------------------------------------------------------------------------------
@@ -1262,7 +1277,7 @@ Public Class frmDrareRix
 
         ' Mono's DataGridView removes the selected rows on Delete without raising UserDeletingRow,
         ' so each row is put to dgvGoods_UserDeletingRow here first, and the grid's own deletion
-        ' then finds no selection.
+        ' then finds no selection. The row leaves the bound table: Mono's Rows.Remove keeps it there.
         If e.KeyCode <> Keys.Delete OrElse Not Me.dgvGoods.AllowUserToDeleteRows Then
             Return
         End If
@@ -1271,7 +1286,7 @@ Public Class frmDrareRix
             Dim eRow As New DataGridViewRowCancelEventArgs(dgvRow)
             dgvGoods_UserDeletingRow(Me.dgvGoods, eRow)
             If eRow.Cancel = False Then
-                Me.dgvGoods.Rows.Remove(dgvRow)
+                CType(dgvRow.DataBoundItem, DataRowView).Delete()
             End If
         Next
         Me.dgvGoods.ClearSelection()
@@ -1861,7 +1876,7 @@ Public Class frmDrareRix
 
         'シフト押しているか
         If m_bShift Then
-            LaunchProgram(strLaunch, "")
+            CommonFunctionCass.LaunchProgram(strLaunch, "")
             m_bShift = False
             Return
         End If
@@ -1906,7 +1921,7 @@ Public Class frmDrareRix
     '
     '-------------------------------------------------------------------------------
     Private Sub llblValnoTor_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llblValnoTor.LinkClicked
-        LaunchProgram("http://www.pricecheck.example/SoftLab.aspx", "")
+        CommonFunctionCass.LaunchProgram("http://www.pricecheck.example/SoftLab.aspx", "")
     End Sub
 
     '-------------------------------------------------------------------------------

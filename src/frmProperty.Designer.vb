@@ -90,6 +90,7 @@ Partial Class frmProperty
         '
         'dtpFrom
         '
+        Me.dtpFrom.CustomFormat = "yyyy/MM/dd"
         Me.dtpFrom.Format = System.Windows.Forms.DateTimePickerFormat.[Custom]
         Me.dtpFrom.Location = New System.Drawing.Point(71, 75)
         Me.dtpFrom.Name = "dtpFrom"

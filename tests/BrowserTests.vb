@@ -6,7 +6,7 @@ Public Class BrowserTests
     ''' <summary>
     ''' A notice link as the search site hands it out: u is the shop URL in Base64 with '=' sent as '*'.
     ''' </summary>
-    Private Shared Function NoticeLink(ByVal strShopUrl As String) As String
+    Friend Shared Function NoticeLink(ByVal strShopUrl As String) As String
         Dim strU As String = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(strShopUrl)).Replace("=", "*")
         Return "http://www.pricecheck.example/GCPNotice.htm?u=" & strU & "&pr=1980&po=1&c=1&s=BeanShop"
     End Function

@@ -71,21 +71,29 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J7_DeleteAsksFirst()
-        NewDataFolder(DATA)
+    Public Sub J7_DeleteAsksThenTheGridShowsTheProductsPages()
+        NewDataFolder(TreeTests.Doc("<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""">" & PAGE_1 & PAGE_2 & PAGE_2.Replace("/2""", "/3""") & "</Goods>"))
         Using frm As frmDrareRix = OpenForm()
+            Dim strUrls As Func(Of String()) = Function() frm.dgvGoods.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(dgvIndex.GOODS_URL).Value)).ToArray()
             Dim pressDelete As Action =
                 Sub()
-                    frm.dgvGoods.ClearSelection()
-                    frm.dgvGoods.Rows(0).Selected = True
+                    ' The middle row is selected by its header, then Delete is pressed on the grid.
+                    Dim args As New MouseEventArgs(MouseButtons.Left, 1, 5, frm.dgvGoods.GetRowDisplayRectangle(1, False).Y + 5, 0)
+                    CallPrivate(frm.dgvGoods, "OnMouseDown", args)
+                    CallPrivate(frm.dgvGoods, "OnMouseUp", args)
                     CallPrivate(frm.dgvGoods, "OnKeyDown", New KeyEventArgs(Keys.Delete))
                 End Sub
             Assert.Equal({"削除してもよろしいですか"}, RunWithDialogs(pressDelete, Reply(DialogResult.Cancel)))
-            Assert.Equal(2, DirectCast(frm.tvGoods.SelectedNode.Tag, XmlElement).ChildNodes.Count)
+            Assert.Equal(3, DirectCast(frm.tvGoods.SelectedNode.Tag, XmlElement).ChildNodes.Count)
             RunWithDialogs(pressDelete, Reply(DialogResult.OK))
             Dim xmlElmGoods As XmlElement = DirectCast(frm.tvGoods.SelectedNode.Tag, XmlElement)
-            Assert.Equal({"http://shop.example/2"}, xmlElmGoods.ChildNodes.Cast(Of XmlElement).Select(Function(x) x.GetAttribute("GCPurl")).ToArray())
-            Assert.Equal(1, frm.dgvGoods.Rows.Count)
+            Assert.Equal({"http://shop.example/1", "http://shop.example/3"}, xmlElmGoods.ChildNodes.Cast(Of XmlElement).Select(Function(x) x.GetAttribute("GCPurl")).ToArray())
+            Assert.Equal({"http://shop.example/1", "http://shop.example/3"}, strUrls())
+
+            WaitLoaded(frm.wbGCP)
+            Clipboard.SetText(BrowserTests.NoticeLink("http://shop.example/4"))
+            frm.tsmiLvPaste.PerformClick()
+            Assert.Equal({"http://shop.example/1", "http://shop.example/3", "http://shop.example/4"}, strUrls())
         End Using
     End Sub
 

@@ -1,5 +1,22 @@
 Public Class OutsideTests
 
+    ''' <summary>
+    ''' Waits until the stand-in's log file holds nLines lines, and returns them.
+    ''' </summary>
+    Private Shared Function ReadLog(ByVal strLog As String, ByVal nLines As Integer) As String()
+        Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+        Do Until (IO.File.Exists(strLog) AndAlso IO.File.ReadAllLines(strLog).Length >= nLines) OrElse swatch.ElapsedMilliseconds > 10000
+            Pump(50)
+        Loop
+        Return If(IO.File.Exists(strLog), IO.File.ReadAllLines(strLog), New String() {})
+    End Function
+
+    Private Shared Function BrowserLog(ByVal strFolder As String) As String
+        Dim strLog As String = IO.Path.Combine(strFolder, "..", "browser.log")
+        Environment.SetEnvironmentVariable("DRARERIX_BROWSER_LOG", strLog)
+        Return strLog
+    End Function
+
     <Fact>
     Public Sub J14_BackupOpensTheDataFolderInTheExplorerStandIn()
         Dim strFolder As String = NewDataFolder(TreeTests.Doc())
@@ -7,25 +24,42 @@ Public Class OutsideTests
         Environment.SetEnvironmentVariable("DRARERIX_EXPLORER_LOG", strLog)
         Using frm As frmDrareRix = OpenForm()
             Assert.Empty(RunWithDialogs(Sub() frm.tsmiFileBackup.PerformClick()))
-            Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
-            Do Until IO.File.Exists(strLog) OrElse swatch.ElapsedMilliseconds > 10000
-                Pump(50)
-            Loop
-            Assert.Equal({strFolder, "DrareRix.xml"}, IO.File.ReadAllLines(strLog))
+            Assert.Equal({strFolder, "DrareRix.xml"}, ReadLog(strLog, 2))
         End Using
     End Sub
 
     <Fact>
-    Public Sub J8_RowHeaderDoubleClickHandsOnlyWebAddressesToTheShell()
-        NewDataFolder(TreeTests.Doc("<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""">" &
+    Public Sub J8_RowHeaderDoubleClickOpensOnlyWebAddressesInTheBrowser()
+        Dim strLog As String = BrowserLog(NewDataFolder(TreeTests.Doc("<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""">" &
             "<Page GCPurl=""ftp://shop.example/a"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" />" &
-            "<Page GCPurl=""http://shop.example/b"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" /></Goods>"))
+            "<Page GCPurl=""http://shop.example/b?x=1&amp;y=2"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" /></Goods>")))
         Using frm As frmDrareRix = OpenForm()
+            ' A double-click on a row header, as the grid receives it from X.
             Dim doubleClick As Func(Of Integer, Action) =
-                Function(nRow) Sub() CallPrivate(frm.dgvGoods, "OnRowHeaderMouseDoubleClick", New DataGridViewCellMouseEventArgs(-1, nRow, 5, 5, New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)))
+                Function(nRow) Sub() CallPrivate(frm.dgvGoods, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, frm.dgvGoods.GetRowDisplayRectangle(nRow, False).Y + 5, 0))
             Assert.Empty(RunWithDialogs(doubleClick(0)))
-            ' Mono cannot hand an address to a browser, so the shell's refusal shows that it was asked.
-            Assert.Single(RunWithDialogs(doubleClick(1), Reply(DialogResult.OK)))
+            Assert.Empty(RunWithDialogs(doubleClick(1)))
+            Assert.Equal({"http://shop.example/b?x=1&y=2"}, ReadLog(strLog, 1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J16_ShiftShowAndTheValnoTorLinkOpenInTheBrowser()
+        Dim strLog As String = BrowserLog(NewDataFolder())
+        Using frm As frmDrareRix = OpenForm()
+            frm.tbcBrowsers.SelectedTab = frm.tpFacebook
+            frm.rbtnFBKB.Checked = True
+            CallPrivate(frm.tbcBrowsers, "OnKeyDown", New KeyEventArgs(Keys.ShiftKey Or Keys.Shift))
+            Assert.Empty(RunWithDialogs(Sub() frm.btnBrwsLaunch.PerformClick()))
+            Assert.Equal({"http://www.pricecheck.example/fbkb.aspx"}, ReadLog(strLog, 1))
+            Assert.Null(frm.wbFacebook.Url)
+
+            Dim args As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+            Assert.Empty(RunWithDialogs(Sub()
+                                            CallPrivate(frm.llblValnoTor, "OnMouseDown", args)
+                                            CallPrivate(frm.llblValnoTor, "OnMouseUp", args)
+                                        End Sub))
+            Assert.Equal("http://www.pricecheck.example/SoftLab.aspx", ReadLog(strLog, 2).Last())
         End Using
     End Sub
 

@@ -20,8 +20,8 @@ Module TestHelper
     End Function
 
     ''' <summary>
-    ''' The search site stand-in, started once, the browser engine stand-in and stubs/path on PATH, as the start
-    ''' command sets them up.
+    ''' The search site stand-in, started once, the browser engine stand-in, stubs/path on PATH and the
+    ''' browser stand-in in BROWSER, as the start command sets them up.
     ''' </summary>
     Private s_site As Net.HttpListener
 
@@ -37,6 +37,7 @@ Module TestHelper
             strStubs = IO.Path.GetDirectoryName(strStubs.TrimEnd(IO.Path.DirectorySeparatorChar))
         Loop
         Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(strStubs, "stubs", "path") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("BROWSER", "mono " & IO.Path.Combine(strStubs, "stubs", "browser", "bin", "Debug", "net48", "browser.exe"))
         Return SearchSite.SearchSite.Start(nPort)
     End Function
 
