@@ -1764,8 +1764,9 @@ Public Class frmDrareRix
         Dim strCalcPath As String
 
         ' calc.exe is looked up in the system folder, not on the search path.
+        ' Where there is no system folder (Mono), the bare name is looked up on the search path.
         strSystemPath = Environment.GetFolderPath(Environment.SpecialFolder.System)
-        strCalcPath = strSystemPath & "\" & "calc.exe"
+        strCalcPath = IO.Path.Combine(strSystemPath, "calc.exe")
         CommonFunctionCass.LaunchProgram(strCalcPath, "")
 
     End Sub

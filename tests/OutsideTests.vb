@@ -29,6 +29,26 @@ Public Class OutsideTests
     End Sub
 
     <Fact>
+    Public Sub J14_CalcOpensTheCalculatorFoundOnThePath()
+        NewDataFolder()
+        ' Mono names a process by its full path.
+        Dim xcalcs As Func(Of IEnumerable(Of Diagnostics.Process)) =
+            Function() Diagnostics.Process.GetProcesses().Where(Function(p) IO.Path.GetFileName(p.ProcessName) = "xcalc")
+        Using frm As frmDrareRix = OpenForm()
+            Dim setBefore As New HashSet(Of Integer)(xcalcs().Select(Function(p) p.Id))
+            Assert.Empty(RunWithDialogs(Sub() frm.tsmiMainCalc.PerformClick()))
+            Dim lstNew As New List(Of Diagnostics.Process)
+            Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+            Do While lstNew.Count = 0 AndAlso swatch.ElapsedMilliseconds < 5000
+                Pump(100)
+                lstNew = xcalcs().Where(Function(p) Not setBefore.Contains(p.Id)).ToList()
+            Loop
+            lstNew.ForEach(Sub(p) p.Kill())
+            Assert.Single(lstNew)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub J8_RowHeaderDoubleClickOpensOnlyWebAddressesInTheBrowser()
         Dim strLog As String = BrowserLog(NewDataFolder(TreeTests.Doc("<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""">" &
             "<Page GCPurl=""ftp://shop.example/a"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" />" &
