@@ -4,10 +4,7 @@ Public Class OutsideTests
     ''' Waits until the stand-in's log file holds nLines lines, and returns them.
     ''' </summary>
     Private Shared Function ReadLog(ByVal strLog As String, ByVal nLines As Integer) As String()
-        Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
-        Do Until (IO.File.Exists(strLog) AndAlso IO.File.ReadAllLines(strLog).Length >= nLines) OrElse swatch.ElapsedMilliseconds > 10000
-            Pump(50)
-        Loop
+        WaitUntil(Function() IO.File.Exists(strLog) AndAlso IO.File.ReadAllLines(strLog).Length >= nLines, 10000)
         Return If(IO.File.Exists(strLog), IO.File.ReadAllLines(strLog), New String() {})
     End Function
 
@@ -38,11 +35,10 @@ Public Class OutsideTests
             Dim setBefore As New HashSet(Of Integer)(xcalcs().Select(Function(p) p.Id))
             Assert.Empty(RunWithDialogs(Sub() frm.tsmiMainCalc.PerformClick()))
             Dim lstNew As New List(Of Diagnostics.Process)
-            Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
-            Do While lstNew.Count = 0 AndAlso swatch.ElapsedMilliseconds < 5000
-                Pump(100)
-                lstNew = xcalcs().Where(Function(p) Not setBefore.Contains(p.Id)).ToList()
-            Loop
+            WaitUntil(Function()
+                          lstNew = xcalcs().Where(Function(p) Not setBefore.Contains(p.Id)).ToList()
+                          Return lstNew.Count > 0
+                      End Function, 5000)
             lstNew.ForEach(Sub(p) p.Kill())
             Assert.Single(lstNew)
         End Using

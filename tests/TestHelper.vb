@@ -55,8 +55,15 @@ Module TestHelper
     ''' Pumps messages until the browser has loaded its page.
     ''' </summary>
     Public Sub WaitLoaded(ByVal wb As WebBrowser)
+        WaitUntil(Function() Not wb.IsBusy AndAlso wb.Document IsNot Nothing, 10000)
+    End Sub
+
+    ''' <summary>
+    ''' Pumps messages until the condition holds or the time is up.
+    ''' </summary>
+    Public Sub WaitUntil(ByVal done As Func(Of Boolean), ByVal nMilliseconds As Integer)
         Dim swatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
-        Do While (wb.IsBusy OrElse wb.Document Is Nothing) AndAlso swatch.ElapsedMilliseconds < 10000
+        Do Until done() OrElse swatch.ElapsedMilliseconds > nMilliseconds
             Pump(20)
         Loop
     End Sub
