@@ -241,6 +241,10 @@ Public Class frmDrareRix
             Me.m_xmlDocGoods.Load(strFileName)
         Catch ex As Exception
             MsgBox("データの読み込みに失敗しました。", MsgBoxStyle.Critical, "エラー")
+            ' A failed load leaves the document without its root. It is made new again, so that
+            ' it can be saved.
+            Me.m_xmlDocGoods.RemoveAll()
+            Me.m_xmlElmRoot = XmlFunc.NewXml(Me.m_xmlDocGoods)
             Return False
         End Try
 
@@ -454,7 +458,8 @@ Public Class frmDrareRix
 
     Private Sub dgvGoods_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dgvGoods.DragOver
 
-        If e.Data.GetDataPresent(DataFormats.Text) Then
+        ' The root stays refused here as in DragEnter.
+        If e.Data.GetDataPresent(DataFormats.Text) AndAlso Me.tvGoods.SelectedNode.Parent IsNot Nothing Then
             e.Effect = DragDropEffects.Link
         Else
             e.Effect = DragDropEffects.None
@@ -698,16 +703,16 @@ Public Class frmDrareRix
         'HTML の　ID が QueryWord　と　Category 　と MinPriceの　Input　から取得する。
         xmlAttr = Me.m_xmlDocGoods.CreateAttribute("GCPQueryWord")
         ' The search conditions are read from the hidden inputs of the first form on the search
-        ' page. They are stored on the Page so that Replay can put them back later. This needs the
-        ' search page to be loaded in wbGCP.
-        strGCPurl = Me.wbGCP.Document.Forms(0).All("txbQueryWordH").GetAttribute(("value"))
+        ' page. They are stored on the Page so that Replay can put them back later. When wbGCP
+        ' does not show the search page, they are stored empty.
+        strGCPurl = If(SearchFormInput("txbQueryWordH")?.GetAttribute(("value")), "")
         xmlAttr.Value = strGCPurl
         xmlElmPage.Attributes.Append(xmlAttr)
         xmlAttr = Me.m_xmlDocGoods.CreateAttribute("GCPCategory")
-        xmlAttr.Value = Me.wbGCP.Document.Forms(0).All("txbCategoryH").GetAttribute(("value"))
+        xmlAttr.Value = If(SearchFormInput("txbCategoryH")?.GetAttribute(("value")), "")
         xmlElmPage.Attributes.Append(xmlAttr)
         xmlAttr = Me.m_xmlDocGoods.CreateAttribute("GCPMinPrice")
-        xmlAttr.Value = Me.wbGCP.Document.Forms(0).All("txbMinPriceH").GetAttribute(("value"))
+        xmlAttr.Value = If(SearchFormInput("txbMinPriceH")?.GetAttribute(("value")), "")
         xmlElmPage.Attributes.Append(xmlAttr)
 
         'ターゲット商品(Product)要素を取得
@@ -740,6 +745,19 @@ Public Class frmDrareRix
         xmlTargeElm.AppendChild(xmlElmPage)
 
         Return xmlElmPage
+
+    End Function
+
+    ''' <summary>
+    ''' The input with this id in the first form of the page in wbGCP, or Nothing when that page
+    ''' has no such form or input (the browser has left the search page, or it did not load).
+    ''' </summary>
+    Private Function SearchFormInput(ByVal strId As String) As HtmlElement
+
+        If Me.wbGCP.Document Is Nothing OrElse Me.wbGCP.Document.Forms.Count = 0 Then
+            Return Nothing
+        End If
+        Return Me.wbGCP.Document.Forms(0).All(strId)
 
     End Function
 #End Region
@@ -1324,6 +1342,7 @@ Public Class frmDrareRix
             If tp.Tag = strKey Then
                 If MsgBox("削除しようとしているデータの内部ブラウザが開いています" + vbCrLf + "ブラウザを閉じますか？", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "質問") = MsgBoxResult.Ok Then
                     Me.tbcBrowsers.TabPages.Remove(tp)
+                    tp.Dispose()
                     Exit For
                 End If
 
@@ -1399,7 +1418,7 @@ Public Class frmDrareRix
                 Me.tsmiBrowserReload.Enabled = True
             Else
                 Me.tsmiBrowserDel.Enabled = True
-                Me.tsmiBrowserDelAll.Enabled = False
+                Me.tsmiBrowserDelAll.Enabled = True
                 Me.tsmiBrowserReload.Enabled = False
             End If
             'メニュー表示
@@ -1413,7 +1432,10 @@ Public Class frmDrareRix
     '-------------------------------------------------------------------------------
     Private Sub tsmiBrowserDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiBrowserDel.Click
 
+        ' A closed tab is disposed with its browser.
+        Dim tp As TabPage = Me.tbcBrowsers.SelectedTab
         Me.tbcBrowsers.TabPages.RemoveAt(Me.tbcBrowsers.SelectedIndex)
+        tp.Dispose()
 
     End Sub
     '-------------------------------------------------------------------------------
@@ -1425,8 +1447,11 @@ Public Class frmDrareRix
         ' Count is read once at the start, so the loop runs Count − 1 times and always removes
         ' index 1. Every tab after the first is closed. For example, with 4 tabs, index 1 is
         ' removed 3 times and only the search tab remains.
+        ' Each closed tab is disposed with its browser.
         For n As Integer = 1 To Me.tbcBrowsers.TabPages.Count - 1
+            Dim tp As TabPage = Me.tbcBrowsers.TabPages(1)
             Me.tbcBrowsers.TabPages.RemoveAt(1)
+            tp.Dispose()
         Next
 
     End Sub
@@ -1528,14 +1553,14 @@ Public Class frmDrareRix
 
         nColumnIndex = dgvIndex.GOODS_QUERY_WORD
         ' Values go into the visible inputs. The category is applied as the selectedIndex of the
-        ' drop-down.
-        Me.wbGCP.Document.Forms(0).All("txbQueryWord").SetAttribute("value", dgvRow.Cells(nColumnIndex).Value)
+        ' drop-down. A page without these inputs gets nothing.
+        SearchFormInput("txbQueryWord")?.SetAttribute("value", dgvRow.Cells(nColumnIndex).Value)
 
         nColumnIndex = dgvIndex.GOODS_CATEGORY
-        Me.wbGCP.Document.Forms(0).All("dlMainCategory").SetAttribute("selectedIndex", dgvRow.Cells(nColumnIndex).Value)
+        SearchFormInput("dlMainCategory")?.SetAttribute("selectedIndex", dgvRow.Cells(nColumnIndex).Value)
 
         nColumnIndex = dgvIndex.GOODS_MIN_PRICE
-        Me.wbGCP.Document.Forms(0).All("txbMinPrice").SetAttribute("value", dgvRow.Cells(nColumnIndex).Value)
+        SearchFormInput("txbMinPrice")?.SetAttribute("value", dgvRow.Cells(nColumnIndex).Value)
 
     End Sub
 
@@ -1834,19 +1859,20 @@ Public Class frmDrareRix
 
         Try
             'Bitmap生成
-            Dim bitmap As New Bitmap(pbxPerson.Image)
-            '画像ファイル保存（Png）（本人キャプチャ保存）
-            Using fs As New System.IO.FileStream(strPersonFile, System.IO.FileMode.Create)
-                bitmap.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
+            Using bitmap As New Bitmap(pbxPerson.Image)
+                '画像ファイル保存（Png）（本人キャプチャ保存）
+                Using fs As New System.IO.FileStream(strPersonFile, System.IO.FileMode.Create)
+                    bitmap.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
+                End Using
             End Using
         Catch ex As Exception
-
+            ' A failed save copies no path and returns False.
+            Return False
         End Try
 
         ' クリップボードに画像格納フォルダのパス設定        
         Clipboard.SetText(strAppPath)
 
-        ' Always returns True, even when the save failed.
         Return True
 
     End Function

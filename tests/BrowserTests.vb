@@ -76,6 +76,33 @@ Public Class BrowserTests
             CallPrivate(frm.tvGoods, "OnDragDrop", New DragEventArgs(data, 0, pt.X, pt.Y, DragDropEffects.Link, DragDropEffects.Link))
             Assert.Equal({SHOP_URL, SHOP_URL & "&y=2"}, Pages(frm).Select(Function(x) x.GetAttribute("GCPurl")).ToArray())
             Assert.Equal(2, frm.dgvGoods.Rows.Count)
+
+            ' With the root selected, the grid refuses the drag while it moves over it.
+            frm.tvGoods.SelectedNode = frm.tvGoods.Nodes(0)
+            Dim eDrag As New DragEventArgs(data, 0, 10, 10, DragDropEffects.Link, DragDropEffects.None)
+            CallPrivate(frm.dgvGoods, "OnDragEnter", eDrag)
+            CallPrivate(frm.dgvGoods, "OnDragOver", eDrag)
+            Assert.Equal(DragDropEffects.None, eDrag.Effect)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J9_J10_AwayFromTheSearchPageLinksAreAddedWithoutConditionsAndReplayDoesNothing()
+        Using frm As frmDrareRix = OpenWithSearch()
+            Clipboard.SetText(NoticeLink(SHOP_URL))
+            frm.tsmiLvPaste.PerformClick()
+            frm.wbGCP.Navigate(SHOP_URL)
+            WaitLoaded(frm.wbGCP)
+
+            frm.dgvGoods.Rows(0).Selected = True
+            RightClick(frm.dgvGoods, 10, 10)
+            frm.tsmiLvReplay.PerformClick()
+
+            Clipboard.SetText(NoticeLink(SHOP_URL & "&y=2"))
+            frm.tsmiLvPaste.PerformClick()
+            Dim xmlElm As XmlElement = Pages(frm)(1)
+            Assert.Equal({SHOP_URL & "&y=2", "", "", ""}, {"GCPurl", "GCPQueryWord", "GCPCategory", "GCPMinPrice"}.Select(Function(a) xmlElm.GetAttribute(a)).ToArray())
+            Assert.Equal(2, frm.dgvGoods.Rows.Count)
         End Using
     End Sub
 

@@ -111,6 +111,17 @@ Public Class TreeTests
     End Sub
 
     <Fact>
+    Public Sub J3_UnreadableDataFileStillCloses()
+        NewDataFolder("<?xml version=""1.0"" encoding=""UTF-8""?><DOC><Goods Name=""Coffee""")
+        Dim frm As frmDrareRix = Nothing
+        Assert.Equal({"データの読み込みに失敗しました。"}, RunWithDialogs(Sub() frm = OpenForm(), Reply(DialogResult.OK)))
+        Using frm
+            Assert.Empty(RunWithDialogs(Sub() frm.Close()))
+            Assert.False(frm.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub J11_TreeMenuAddsDeletesAndCopies()
         NewDataFolder(Doc(Goods("Coffee", "False", Today), Goods("Tea", "False", Today)))
         Using frm As frmDrareRix = OpenForm()
