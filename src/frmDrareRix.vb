@@ -265,10 +265,10 @@ Public Class frmDrareRix
             If strWarning = "True" Then
                 ' A product expires once FromDate plus DaySpan days is today or earlier. For
                 ' example, a FromDate ten days ago with a DaySpan of 10 gives today, and that
-                ' already counts as expired because the test is "<=".
+                ' already counts as expired because the test is "<=". An empty DaySpan counts as 0.
                 Dim dtFromDay As DateTime = CDate(xmlElmGoods.GetAttribute("FromDate"))
                 Dim dtDayWarning As DateTime
-                Dim intDaySpan As Integer = CInt(xmlElmGoods.GetAttribute("DaySpan"))
+                Dim intDaySpan As Integer = CInt(Val(xmlElmGoods.GetAttribute("DaySpan")))
                 Dim timeDaySpan As New TimeSpan(intDaySpan, 0, 0, 0)
                 dtDayWarning = dtFromDay.Add(timeDaySpan)
 
@@ -1728,8 +1728,9 @@ Public Class frmDrareRix
             If frmProp.ckbxUseWarnig.Checked = True Then
                 Dim dtFromDay As DateTime = frmProp.dtpFrom.Value
                 ' Only this node's icon is recalculated. The overall expiry flag is left as it is.
-                ' A FromDate 40 days ago with a DaySpan of 30 shows the red folder.
-                Dim timeDaySpan As New TimeSpan(CInt(frmProp.rtxbDaySpan.Text), 0, 0, 0)
+                ' A FromDate 40 days ago with a DaySpan of 30 shows the red folder. An empty day
+                ' span counts as 0, as LoadTreeGoods reads it.
+                Dim timeDaySpan As New TimeSpan(CInt(Val(frmProp.rtxbDaySpan.Text)), 0, 0, 0)
                 If dtFromDay.Add(timeDaySpan) <= Today Then
                     Me.m_tvNodeFocus.ImageIndex = 2
                     Me.m_tvNodeFocus.SelectedImageIndex = 3

@@ -100,6 +100,26 @@ Public Class TreeTests
     End Sub
 
     <Fact>
+    Public Sub J11_EmptyDaySpanCountsAsNoDaysHereAndAtTheNextStart()
+        NewDataFolder(Doc(Goods("Coffee", "False", Today)))
+        Using frm As frmDrareRix = OpenForm()
+            RightClickNode(frm, frm.tvGoods.Nodes(0).Nodes(0))
+            RunWithDialogs(Sub() frm.tsmiTreeProperty.PerformClick(),
+                Sub(dlg)
+                    Dim frmProp As frmProperty = DirectCast(dlg, frmProperty)
+                    frmProp.ckbxUseWarnig.Checked = True
+                    frmProp.rtxbDaySpan.Text = ""
+                    frmProp.OK_Button.PerformClick()
+                End Sub)
+            Assert.Equal(2, frm.tvGoods.Nodes(0).Nodes(0).ImageIndex)
+            frm.Close()
+        End Using
+        Dim frmNext As frmDrareRix = Nothing
+        Assert.Equal({"購入期限が来た商品があります。(赤いフォルダ)"}, RunWithDialogs(Sub() frmNext = OpenForm(), Reply(DialogResult.OK)))
+        frmNext.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub J3_FailedSaveSaysSoAndKeepsTheWindowOpen()
         Dim strFolder As String = NewDataFolder()
         IO.Directory.CreateDirectory(IO.Path.Combine(strFolder, "DrareRix.xml"))
