@@ -1862,6 +1862,8 @@ Public Class frmDrareRix
             'Bitmap生成
             Using bitmap As New Bitmap(pbxPerson.Image)
                 '画像ファイル保存（Png）（本人キャプチャ保存）
+                ' Saved through a stream, which reads the backslash path as other file access does
+                ' (MONO_IOMAP); Mono's Bitmap.Save to a file name does not.
                 Using fs As New System.IO.FileStream(strPersonFile, System.IO.FileMode.Create)
                     bitmap.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
                 End Using
