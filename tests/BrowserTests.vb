@@ -1,7 +1,6 @@
 Public Class BrowserTests
 
     Private Const SHOP_URL As String = "http://shop.example/item?id=42&x=1"
-    Private Const PRODUCT As String = "<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""" />"
 
     ''' <summary>
     ''' A notice link as the search site hands it out: u is the shop URL in Base64 with '=' sent as '*'.
@@ -15,7 +14,7 @@ Public Class BrowserTests
     ''' Opens the window and runs a search on the search page, as the user does before taking a link.
     ''' </summary>
     Private Shared Function OpenWithSearch() As frmDrareRix
-        NewDataFolder(TreeTests.Doc(PRODUCT))
+        NewDataFolder(TreeTests.Doc(TreeTests.Goods("Coffee", "False", #1/1/2020#)))
         Dim frm As frmDrareRix = OpenForm()
         WaitLoaded(frm.wbGCP)
         frm.wbGCP.Navigate(AppConstClass.GCP_URL & "?txbQueryWord=coffee&dlMainCategory=2&txbMinPrice=900")

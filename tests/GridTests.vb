@@ -3,8 +3,8 @@ Public Class GridTests
     Private Const PAGE_1 As String = "<Page GCPurl=""http://shop.example/1"" GCPprice=""1200"" GCPQuantity=""2"" GCPpostage=""500"" GCPFee=""300"" GCPPoint=""12"" GCPSetQuantity=""4"" GCPCardFlag=""1"" GCPShopName=""Shop1"" GCPNote="""" GCPQueryWord=""beans"" GCPCategory=""2"" GCPMinPrice=""900"" />"
     Private Const PAGE_2 As String = "<Page GCPurl=""http://shop.example/2"" GCPprice=""1000"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" GCPCardFlag=""0"" GCPShopName=""Shop2"" GCPNote="""" />"
     Private Shared ReadOnly DATA As String = TreeTests.Doc(
-        "<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""">" & PAGE_1 & PAGE_2 & "</Goods>",
-        "<Goods Name=""Tea"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""" />")
+        TreeTests.Goods("Coffee", "False", #1/1/2020#, PAGE_1 & PAGE_2),
+        TreeTests.Goods("Tea", "False", #1/1/2020#))
 
     Private Shared Function Page(ByVal frm As frmDrareRix, ByVal nIndex As Integer) As XmlElement
         Return DirectCast(DirectCast(frm.tvGoods.Nodes(0).Nodes(0).Tag, XmlElement).ChildNodes(nIndex), XmlElement)
@@ -72,7 +72,7 @@ Public Class GridTests
 
     <Fact>
     Public Sub J7_DeleteAsksThenTheGridShowsTheProductsPages()
-        NewDataFolder(TreeTests.Doc("<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""">" & PAGE_1 & PAGE_2 & PAGE_2.Replace("/2""", "/3""") & "</Goods>"))
+        NewDataFolder(TreeTests.Doc(TreeTests.Goods("Coffee", "False", #1/1/2020#, PAGE_1 & PAGE_2 & PAGE_2.Replace("/2""", "/3"""))))
         Using frm As frmDrareRix = OpenForm()
             Dim strUrls As Func(Of String()) = Function() frm.dgvGoods.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(dgvIndex.GOODS_URL).Value)).ToArray()
             Dim pressDelete As Action =

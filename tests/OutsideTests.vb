@@ -46,9 +46,9 @@ Public Class OutsideTests
 
     <Fact>
     Public Sub J8_RowHeaderDoubleClickOpensOnlyWebAddressesInTheBrowser()
-        Dim strLog As String = BrowserLog(NewDataFolder(TreeTests.Doc("<Goods Name=""Coffee"" UseWarning=""False"" FromDate=""2020/01/01"" DaySpan=""30"" Memo="""">" &
+        Dim strLog As String = BrowserLog(NewDataFolder(TreeTests.Doc(TreeTests.Goods("Coffee", "False", #1/1/2020#,
             "<Page GCPurl=""ftp://shop.example/a"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" />" &
-            "<Page GCPurl=""http://shop.example/b?x=1&amp;y=2"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" /></Goods>")))
+            "<Page GCPurl=""http://shop.example/b?x=1&amp;y=2"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" />"))))
         Using frm As frmDrareRix = OpenForm()
             ' A double-click on a row header, as the grid receives it from X.
             Dim doubleClick As Func(Of Integer, Action) =

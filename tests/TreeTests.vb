@@ -2,7 +2,7 @@ Public Class TreeTests
 
     Private Const PAGE As String = "<Page GCPurl=""http://shop.example/a"" GCPprice=""100"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" GCPCardFlag=""0"" GCPShopName=""A"" GCPNote="""" GCPQueryWord="""" GCPCategory=""0"" GCPMinPrice="""" />"
 
-    Private Shared Function Goods(ByVal strName As String, ByVal strWarning As String, ByVal dtFrom As Date, Optional ByVal strPages As String = "") As String
+    Friend Shared Function Goods(ByVal strName As String, ByVal strWarning As String, ByVal dtFrom As Date, Optional ByVal strPages As String = "") As String
         Return String.Format("<Goods Name=""{0}"" UseWarning=""{1}"" FromDate=""{2:yyyy/MM/dd}"" DaySpan=""30"" Memo="""">{3}</Goods>", strName, strWarning, dtFrom, strPages)
     End Function
 
