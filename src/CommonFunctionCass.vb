@@ -49,8 +49,7 @@ Public Class CommonFunctionCass
         ' the program did not launch.
         Try
             'アプリケーションを起動する
-            Dim p As System.Diagnostics.Process = _
-                System.Diagnostics.Process.Start(psi)
+            System.Diagnostics.Process.Start(psi)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "プログラム実行エラー")
         End Try

@@ -352,7 +352,6 @@ Public Class frmDrareRix
         '属性追加
         '商品名
         xmlAttr = Me.m_xmlDocGoods.CreateAttribute("Name")
-        xmlAttr = Me.m_xmlDocGoods.CreateAttribute("Name")
         xmlAttr.Value = strNewGoodsName
         xmlElmNewGoods.Attributes.Append(xmlAttr)
         '警告フラグ
@@ -705,14 +704,13 @@ Public Class frmDrareRix
         ' The search conditions are read from the hidden inputs of the first form on the search
         ' page. They are stored on the Page so that Replay can put them back later. When wbGCP
         ' does not show the search page, they are stored empty.
-        strGCPurl = If(SearchFormInput("txbQueryWordH")?.GetAttribute(("value")), "")
-        xmlAttr.Value = strGCPurl
+        xmlAttr.Value = If(SearchFormInput("txbQueryWordH")?.GetAttribute("value"), "")
         xmlElmPage.Attributes.Append(xmlAttr)
         xmlAttr = Me.m_xmlDocGoods.CreateAttribute("GCPCategory")
-        xmlAttr.Value = If(SearchFormInput("txbCategoryH")?.GetAttribute(("value")), "")
+        xmlAttr.Value = If(SearchFormInput("txbCategoryH")?.GetAttribute("value"), "")
         xmlElmPage.Attributes.Append(xmlAttr)
         xmlAttr = Me.m_xmlDocGoods.CreateAttribute("GCPMinPrice")
-        xmlAttr.Value = If(SearchFormInput("txbMinPriceH")?.GetAttribute(("value")), "")
+        xmlAttr.Value = If(SearchFormInput("txbMinPriceH")?.GetAttribute("value"), "")
         xmlElmPage.Attributes.Append(xmlAttr)
 
         'ターゲット商品(Product)要素を取得
@@ -1211,9 +1209,6 @@ Public Class frmDrareRix
     '-------------------------------------------------------------------------------
     Private Function SearchXmlNode(ByVal xmlElmParent As XmlElement, ByVal strUrl As String) As XmlElement
 
-        Dim bAlreadyRegister As Boolean = False
-        Dim xmlElmPage As XmlElement
-
         ' Returns the first Page with this GCPurl, or Nothing.
         For Each xmlElm As XmlElement In xmlElmParent.ChildNodes
 
@@ -1326,7 +1321,6 @@ Public Class frmDrareRix
 
         Dim strKey As String
 
-        Dim dt As DataTable
         Dim tp As TabPage
         Dim xmlElmGoods, xmlElmPage As XmlElement
 
@@ -1349,8 +1343,6 @@ Public Class frmDrareRix
             End If
         Next tp
 
-
-        dt = CType(Me.dgvGoods.DataSource, DataSet).Tables(0)
 
         'ターゲットノードのエレメントを内部タグから取得
         Dim tvNode As TreeNode
@@ -1966,7 +1958,7 @@ Public Class frmDrareRix
         processinfo.Arguments = strArguments
 
         Try
-            Dim process As System.Diagnostics.Process = System.Diagnostics.Process.Start(processinfo)
+            System.Diagnostics.Process.Start(processinfo)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "プログラム実行エラー")
         End Try
