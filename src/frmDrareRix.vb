@@ -635,10 +635,10 @@ Public Class frmDrareRix
 
         Dim strGCPurl As String = ""
 
-        For Each XmlQuery As String In strQueryArray
+        For Each strQuery As String In strQueryArray
 
             'クエリパラメータの文字列パース
-            Dim strQueryParamArray As String() = XmlQuery.Split(New [Char]() {"="c})
+            Dim strQueryParamArray As String() = strQuery.Split(New [Char]() {"="c})
             ' Each parameter is split on "=", and only the part after the first "=" is kept. This
             ' is why the "u" value arrives with "=" replaced by "*" and has it put back before
             ' decoding. Unknown keys are ignored.
