@@ -27,7 +27,7 @@ Public Class BrowserTests
     End Function
 
     <Fact>
-    Public Sub J1_StatusShowsLoadingThenDone()
+    Public Sub StatusShowsLoadingThenDone()
         NewDataFolder()
         Dim frm As New frmDrareRix
         Dim lstTexts As New List(Of String)
@@ -42,7 +42,7 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
-    Public Sub J9_PastedNoticeLinkBecomesAPage()
+    Public Sub PastedNoticeLinkBecomesAPage()
         Using frm As frmDrareRix = OpenWithSearch()
             Clipboard.SetText(NoticeLink(SHOP_URL))
             frm.tsmiLvPaste.PerformClick()
@@ -62,7 +62,7 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
-    Public Sub J9_LinkDroppedOnTheGridOrAProductBecomesAPage()
+    Public Sub LinkDroppedOnTheGridOrAProductBecomesAPage()
         Using frm As frmDrareRix = OpenWithSearch()
             Dim data As New DataObject(DataFormats.Text, NoticeLink(SHOP_URL))
             CallPrivate(frm.dgvGoods, "OnDragDrop", New DragEventArgs(data, 0, 10, 10, DragDropEffects.Link, DragDropEffects.Link))
@@ -86,7 +86,7 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
-    Public Sub J9_J10_AwayFromTheSearchPageLinksAreAddedWithoutConditionsAndReplayDoesNothing()
+    Public Sub AwayFromTheSearchPageLinksAreAddedWithoutConditionsAndReplayDoesNothing()
         Using frm As frmDrareRix = OpenWithSearch()
             Clipboard.SetText(NoticeLink(SHOP_URL))
             frm.tsmiLvPaste.PerformClick()
@@ -106,7 +106,7 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
-    Public Sub J10_ReplayPutsTheConditionsBackIntoTheSearchForm()
+    Public Sub ReplayPutsTheConditionsBackIntoTheSearchForm()
         Using frm As frmDrareRix = OpenWithSearch()
             Clipboard.SetText(NoticeLink(SHOP_URL))
             frm.tsmiLvPaste.PerformClick()
@@ -127,7 +127,7 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
-    Public Sub J13_TabMenuReloadsTheSearchPageAndClosesOtherTabs()
+    Public Sub TabMenuReloadsTheSearchPageAndClosesOtherTabs()
         Using frm As frmDrareRix = OpenWithSearch()
             RightClick(frm.tbcBrowsers, 10, 5)
             Assert.Equal({True, False}, {frm.tsmiBrowserReload.Enabled, frm.tsmiBrowserDel.Enabled})
@@ -145,7 +145,7 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
-    Public Sub J16_ShowOpensTheCheckedPageInTheTab()
+    Public Sub ShowOpensTheCheckedPageInTheTab()
         NewDataFolder()
         Using frm As frmDrareRix = OpenForm()
             frm.tbcBrowsers.SelectedTab = frm.tpFacebook

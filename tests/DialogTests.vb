@@ -1,7 +1,7 @@
 Public Class DialogTests
 
     <Fact>
-    Public Sub J14_AboutShowsTheAssemblyInformation()
+    Public Sub AboutShowsTheAssemblyInformation()
         NewDataFolder()
         Using frm As frmDrareRix = OpenForm()
             Dim strShown As String() = Nothing
@@ -17,7 +17,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J15_CaptureShowsAndSavesTheCameraPicture()
+    Public Sub CaptureShowsAndSavesTheCameraPicture()
         Dim strFolder As String = NewDataFolder()
         Dim strImage As String = IO.Path.Combine(strFolder, "..", "camera.png")
         Using bmp As New Bitmap(8, 6)

@@ -23,7 +23,7 @@ Public Class GridTests
     End Function
 
     <Fact>
-    Public Sub J4_RootShowsEachProductWithItsPageCount()
+    Public Sub RootShowsEachProductWithItsPageCount()
         NewDataFolder(DATA)
         Using frm As frmDrareRix = OpenForm()
             frm.tvGoods.SelectedNode = frm.tvGoods.Nodes(0)
@@ -34,7 +34,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J5_PagesShowTotalAndUnitPriceInPink()
+    Public Sub PagesShowTotalAndUnitPriceInPink()
         NewDataFolder(DATA)
         Using frm As frmDrareRix = OpenForm()
             Dim row As DataGridViewRow = frm.dgvGoods.Rows(0)
@@ -47,7 +47,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J6_EditedPriceIsWrittenAndTheTotalFollows()
+    Public Sub EditedPriceIsWrittenAndTheTotalFollows()
         NewDataFolder(DATA)
         Using frm As frmDrareRix = OpenForm()
             Assert.Equal("", EditCell(frm, dgvIndex.GOODS_PRICE, "1500"))
@@ -59,7 +59,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J6_NonNumberAndZeroQuantityAreRefused()
+    Public Sub NonNumberAndZeroQuantityAreRefused()
         NewDataFolder(DATA)
         Using frm As frmDrareRix = OpenForm()
             Assert.Equal("1以上の数値を入力します。", EditCell(frm, dgvIndex.GOODS_QUANTITY, "0"))
@@ -71,7 +71,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J7_DeleteAsksThenTheGridShowsTheProductsPages()
+    Public Sub DeleteAsksThenTheGridShowsTheProductsPages()
         NewDataFolder(TreeTests.Doc(TreeTests.Goods("Coffee", "False", #1/1/2020#, PAGE_1 & PAGE_2 & PAGE_2.Replace("/2""", "/3"""))))
         Using frm As frmDrareRix = OpenForm()
             Dim strUrls As Func(Of String()) = Function() frm.dgvGoods.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(dgvIndex.GOODS_URL).Value)).ToArray()

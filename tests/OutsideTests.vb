@@ -15,7 +15,7 @@ Public Class OutsideTests
     End Function
 
     <Fact>
-    Public Sub J14_BackupOpensTheDataFolderInTheExplorerStandIn()
+    Public Sub BackupOpensTheDataFolderInTheExplorerStandIn()
         Dim strFolder As String = NewDataFolder(TreeTests.Doc())
         Dim strLog As String = IO.Path.Combine(strFolder, "..", "explorer.log")
         Environment.SetEnvironmentVariable("DRARERIX_EXPLORER_LOG", strLog)
@@ -26,7 +26,7 @@ Public Class OutsideTests
     End Sub
 
     <Fact>
-    Public Sub J14_CalcOpensTheCalculatorFoundOnThePath()
+    Public Sub CalcOpensTheCalculatorFoundOnThePath()
         NewDataFolder()
         ' Mono names a process by its full path.
         Dim xcalcs As Func(Of IEnumerable(Of Diagnostics.Process)) =
@@ -45,7 +45,7 @@ Public Class OutsideTests
     End Sub
 
     <Fact>
-    Public Sub J8_RowHeaderDoubleClickOpensOnlyWebAddressesInTheBrowser()
+    Public Sub RowHeaderDoubleClickOpensOnlyWebAddressesInTheBrowser()
         Dim strLog As String = BrowserLog(NewDataFolder(TreeTests.Doc(TreeTests.Goods("Coffee", "False", #1/1/2020#,
             "<Page GCPurl=""ftp://shop.example/a"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" />" &
             "<Page GCPurl=""http://shop.example/b?x=1&amp;y=2"" GCPprice=""1"" GCPQuantity=""1"" GCPpostage=""0"" GCPFee=""0"" GCPPoint=""0"" GCPSetQuantity=""1"" />"))))
@@ -60,7 +60,7 @@ Public Class OutsideTests
     End Sub
 
     <Fact>
-    Public Sub J16_ShiftShowAndTheValnoTorLinkOpenInTheBrowser()
+    Public Sub ShiftShowAndTheValnoTorLinkOpenInTheBrowser()
         Dim strLog As String = BrowserLog(NewDataFolder())
         Using frm As frmDrareRix = OpenForm()
             frm.tbcBrowsers.SelectedTab = frm.tpFacebook

@@ -15,7 +15,7 @@ Public Class TreeTests
     End Function
 
     <Fact>
-    Public Sub J1_StartLoadsProductsAndSelectsTheFirst()
+    Public Sub StartLoadsProductsAndSelectsTheFirst()
         NewDataFolder(Doc(Goods("Coffee", "False", Today, PAGE), Goods("Tea", "False", Today)))
         Using frm As frmDrareRix = OpenForm()
             Assert.Equal("商品", frm.tvGoods.Nodes(0).Text)
@@ -26,7 +26,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J1_StartWithoutDataShowsThePlaceholder()
+    Public Sub StartWithoutDataShowsThePlaceholder()
         NewDataFolder()
         Using frm As frmDrareRix = OpenForm()
             Assert.Equal({"新しい商品名"}, Names(frm))
@@ -35,7 +35,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J2_ProductPastItsDateIsRedAndWarned()
+    Public Sub ProductPastItsDateIsRedAndWarned()
         NewDataFolder(Doc(Goods("Old", "True", Today.AddDays(-30)), Goods("New", "True", Today.AddDays(-29)), Goods("Off", "False", Today.AddDays(-90))))
         Dim frm As frmDrareRix = Nothing
         Dim lstTexts As List(Of String) = RunWithDialogs(Sub() frm = OpenForm(), Reply(DialogResult.OK))
@@ -49,7 +49,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J2_NothingDueGivesNoWarning()
+    Public Sub NothingDueGivesNoWarning()
         NewDataFolder(Doc(Goods("New", "True", Today)))
         Dim frm As frmDrareRix = Nothing
         Assert.Empty(RunWithDialogs(Sub() frm = OpenForm()))
@@ -57,7 +57,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J3_ClosingSavesAndANewWindowReadsItBack()
+    Public Sub ClosingSavesAndANewWindowReadsItBack()
         Dim strFolder As String = NewDataFolder(Doc(Goods("Coffee", "False", Today)))
         Using frm As frmDrareRix = OpenForm()
             frm.tsmiTreeAdd.PerformClick()
@@ -72,7 +72,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J11_PropertyDialogWritesTheProductAndRecolours()
+    Public Sub PropertyDialogWritesTheProductAndRecolours()
         Dim strFolder As String = NewDataFolder(Doc(Goods("Coffee", "False", Today)))
         Using frm As frmDrareRix = OpenForm()
             Dim tvNode As TreeNode = frm.tvGoods.Nodes(0).Nodes(0)
@@ -100,7 +100,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J11_EmptyDaySpanCountsAsNoDaysHereAndAtTheNextStart()
+    Public Sub EmptyDaySpanCountsAsNoDaysHereAndAtTheNextStart()
         NewDataFolder(Doc(Goods("Coffee", "False", Today)))
         Using frm As frmDrareRix = OpenForm()
             RightClickNode(frm, frm.tvGoods.Nodes(0).Nodes(0))
@@ -120,7 +120,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J3_FailedSaveSaysSoAndKeepsTheWindowOpen()
+    Public Sub FailedSaveSaysSoAndKeepsTheWindowOpen()
         Dim strFolder As String = NewDataFolder()
         IO.Directory.CreateDirectory(IO.Path.Combine(strFolder, "DrareRix.xml"))
         Using frm As frmDrareRix = OpenForm()
@@ -131,7 +131,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J3_UnreadableDataFileStillCloses()
+    Public Sub UnreadableDataFileStillCloses()
         NewDataFolder("<?xml version=""1.0"" encoding=""UTF-8""?><DOC><Goods Name=""Coffee""")
         Dim frm As frmDrareRix = Nothing
         Assert.Equal({"データの読み込みに失敗しました。"}, RunWithDialogs(Sub() frm = OpenForm(), Reply(DialogResult.OK)))
@@ -142,7 +142,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J11_TreeMenuAddsDeletesAndCopies()
+    Public Sub TreeMenuAddsDeletesAndCopies()
         NewDataFolder(Doc(Goods("Coffee", "False", Today), Goods("Tea", "False", Today)))
         Using frm As frmDrareRix = OpenForm()
             Dim xmlElmRoot As XmlElement = DirectCast(DirectCast(frm.tvGoods.Nodes(0).Nodes(0).Tag, XmlElement).ParentNode, XmlElement)
@@ -169,7 +169,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub J12_RenameWritesTheNameAndRefusesEmptyAndRoot()
+    Public Sub RenameWritesTheNameAndRefusesEmptyAndRoot()
         NewDataFolder(Doc(Goods("Coffee", "False", Today)))
         Using frm As frmDrareRix = OpenForm()
             Dim tvNode As TreeNode = frm.tvGoods.Nodes(0).Nodes(0)
